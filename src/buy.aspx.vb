@@ -1,0 +1,57 @@
+Imports System.Data
+
+Public Class buy
+    Inherits System.Web.UI.Page
+    Protected WithEvents DataGrid1 As System.Web.UI.WebControls.DataGrid
+
+#Region " Web 窗体设计器生成的代码 "
+
+    '该调用是 Web 窗体设计器所必需的。
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+    Private designerPlaceholderDeclaration As System.Object
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        '不要使用代码编辑器修改它。
+        InitializeComponent()
+    End Sub
+
+#End Region
+    Public Sub CreateDataSourceshop()
+
+        Dim dt As DataTable = New DataTable
+        Dim dr As DataRow
+        Dim i As Integer
+        Dim aa() As String
+        Dim mystr() As String
+        dt.Columns.Add(New DataColumn("ID", GetType(Integer)))
+        dt.Columns.Add(New DataColumn("资源ID", GetType(Integer)))
+
+        dt.Columns.Add(New DataColumn("资源名称", GetType(String)))
+        dt.Columns.Add(New DataColumn("开始时间", GetType(DateTime)))
+        dt.Columns.Add(New DataColumn("结束时间", GetType(DateTime)))
+        dt.Columns.Add(New DataColumn("数量", GetType(Integer)))
+        aa = Split(Session("allrec"), "|")
+        For i = 0 To aa.Length - 1
+            mystr = Split(aa(i), ",")
+            If mystr.Length > 1 Then
+                dr = dt.NewRow
+                dr(0) = i + 1
+                dr(1) = mystr(0)
+                dr(2) = mystr(1)
+                dr(3) = CDate(mystr(2))
+                dr(4) = CDate(mystr(3))
+                dr(5) = CInt(mystr(4))
+                dt.Rows.Add(dr)
+            End If
+        Next
+        DataGrid1.DataSource = dt
+    End Sub
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        CreateDataSourceshop()
+    End Sub
+
+End Class
