@@ -1,0 +1,1 @@
+<%@ Application Language="vb" Inherits="WebApplication1.Global" %>
