@@ -58,6 +58,7 @@ Public Class class_list
            msg.Text = "没有您要查找的数据！"
        End If
        DataList1.DataBind()
+       Datalist2.DataBind()
        PrintStatus()
    End Sub
 
@@ -91,7 +92,7 @@ Public Class class_list
    Sub ShowNext(ByVal s As Object, ByVal e As EventArgs)
 
        '下一页
-       If CInt(intCurrIndex.Text) + 1 < CInt(intRecordCount.Text) Then
+       If CInt(intCurrIndex.Text) + CInt(intPageSize.Text) < CInt(intRecordCount.Text) Then
            intCurrIndex.Text = (CInt(intCurrIndex.Text) + CInt(intPageSize.Text)).ToString()
        End If
        DataBind2()
