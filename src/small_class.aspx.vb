@@ -48,8 +48,7 @@ Public Class small_class
         Page.DataBind()
     End Function
     Sub selelt(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' Label1 keeps its text across postbacks, which lets Button1_Click refresh the grid for
-        ' this category.
+        ' Label1 keeps its text across postbacks: the category whose subcategories the grid shows.
         Label1.Text = DropDownList1.SelectedValue
         Dim ssad As String = DropDownList1.SelectedValue
         BindgridList(ssad)
@@ -66,8 +65,8 @@ Public Class small_class
         ' left to the database.
         Dim ss As String = "INSERT INTO [class] ([class], [compositor], [appertain], [brs],[toptuijian]) VALUES ('" & Replace(TextBox1.Text, "'", "''") & "', '" & Replace(TextBox2.Text, "'", "''") & "', '" & Replace(DropDownList1.SelectedValue, "'", "''") & "', '0','" & Replace(RadioButtonList1.SelectedValue, "'", "''") & "')"
         insertCreate(ss)
-        ' The grid shows the category last picked through selelt, which can differ from the list's
-        ' current value.
+        ' The grid shows the category the subcategory was added to.
+        Label1.Text = DropDownList1.SelectedValue
         BindgridList(Label1.Text)
     End Sub
     Function EvenOrOddmoney(ByVal toptuijian As Integer) As String
