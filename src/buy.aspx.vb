@@ -48,9 +48,15 @@ Public Class buy
             End If
         Next
         DataGrid1.DataSource = dt
+        DataGrid1.DataBind()
     End Sub
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Request.QueryString("action") = "on" Then
+            '预订一项：资源ID,资源名称,开始时间,结束时间,数量
+            Session("allrec") &= Request.QueryString("id") & "," & Request.QueryString("name") & "," & Request.QueryString("start") & "," & Request.QueryString("end") & "," & Request.QueryString("num") & "|"
+            Response.Redirect("buy.aspx")
+        End If
         CreateDataSourceshop()
     End Sub
 
