@@ -23,7 +23,9 @@ Module Program
         b.Database = ""
         Using db As New MySqlConnection(b.ConnectionString)
             db.Open()
-            If New MySqlCommand("SHOW DATABASES LIKE '" & name & "'", db).ExecuteScalar() IsNot Nothing Then Return
+            Dim find As New MySqlCommand("SHOW DATABASES LIKE @name", db)
+            find.Parameters.AddWithValue("@name", name)
+            If find.ExecuteScalar() IsNot Nothing Then Return
             schema = Regex.Replace(schema, "IDENTITY\s*\(\s*1\s*,\s*1\s*\)", "AUTO_INCREMENT", RegexOptions.IgnoreCase)
             schema = Regex.Replace(schema, "\bbit\b", "tinyint(1)", RegexOptions.IgnoreCase)
             Call New MySqlCommand($"CREATE DATABASE {name} CHARACTER SET utf8mb4; USE {name}; SET sql_mode='MSSQL'; {schema}", db).ExecuteNonQuery()
@@ -45,7 +47,7 @@ Module Program
                     Case &H10 ' LOGIN7
                         o.Write(CByte(&HE3)) : o.Write(CUShort(8)) : o.Write(CByte(7)) : o.Write(CByte(5)) : o.Write(Collation) : o.Write(CByte(0))
                         Dim name = Encoding.Unicode.GetBytes("SQL Server")
-                        o.Write(CByte(&HAD)) : o.Write(CUShort(10 + name.Length)) : o.Write(New Byte() {1, &H74, 0, 0, 4, 10})
+                        o.Write(CByte(&HAD)) : o.Write(CUShort(10 + name.Length)) : o.Write(New Byte() {1, &H74, 0, 0, 4}) : o.Write(CByte(name.Length \ 2))
                         o.Write(name) : o.Write(New Byte() {10, 0, 0, 0})
                         Done(o, 0, 0)
                     Case 1 ' SQL batch
