@@ -96,8 +96,10 @@ Public Class MemberTests
         Site.Db("INSERT INTO money (foruser, money, jifen) VALUES (@p0, 30, 0), (@p0, 40, 5)", member)
         Browser.LogIn(member)
         Assert.Contains("<td>你好</td><td>欢迎</td>", Browser.Html)
-        Assert.Matches("id=""Datamymoney""[\s\S]*<td>30</td><td>0</td>[\s\S]*<td>40</td><td>5</td>[\s\S]*id=""DataGrid1""", Browser.Html)
-        Assert.Matches("id=""DataGrid1""(?:(?!<table)[\s\S])*<td>40</td>", Browser.Html)
+        Assert.Matches("id=""Datamymoney""[\s\S]*<td>30</td><td>0</td>[\s\S]*<td>40</td><td>5</td>", Browser.Html)
+        Dim points = Regex.Match(Browser.Html, "id=""DataGrid1""[\s\S]*?</table>").Value
+        Assert.Contains("<td>40</td><td>5</td>", points)
+        Assert.DoesNotContain("<td>30</td>", points)
         Assert.Matches("<td>总收入</td>\s*</tr><tr>\s*<td>88</td>", Browser.Html)
     End Sub
 

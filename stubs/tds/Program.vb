@@ -79,13 +79,7 @@ Module Program
                 Return If(length = &HFFFF, DBNull.Value, Encoding.Unicode.GetString(r.ReadBytes(length)))
             Case &H26
                 r.ReadByte()
-                Select Case r.ReadByte()
-                    Case 0 : Return DBNull.Value
-                    Case 1 : Return r.ReadByte()
-                    Case 2 : Return r.ReadInt16()
-                    Case 4 : Return r.ReadInt32()
-                    Case Else : Return r.ReadInt64()
-                End Select
+                Return If(r.ReadByte() = 0, DBNull.Value, CObj(r.ReadInt32()))
         End Select
         Throw New NotSupportedException("parameter type " & type)
     End Function
