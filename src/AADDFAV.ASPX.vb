@@ -30,7 +30,7 @@ Public Class AaddFav
         Page.DataBind()
     End Sub
     Function MyInsertMethod(ByVal name As String, ByVal money As String, ByVal vipmoney As String, ByVal idothers As Integer, ByVal username As String, ByVal jifen As String) As Integer
-        'insert方法  向fav表中添加一行数据
+        'insert方法  向fav表中添加一行数据，名称、价格、会员价和积分按 idothers 取自 shop_main
 
         Dim strConn As String
         strConn = sqlstring
@@ -39,7 +39,7 @@ Public Class AaddFav
         objConn = New SqlConnection(strConn)
 
         Dim strSQL As String
-        strSQL = "INSERT INTO [fav] ([name], [money], [vipmoney], [idothers], [username],[fandian]) VALUES (@name, @money, @vipmoney, @idothers, @username,@jifen)"
+        strSQL = "INSERT INTO [fav] ([name], [money], [vipmoney], [idothers], [username],[fandian]) SELECT [name], [money], [vipmoney], [id], @username, [jifen] FROM [shop_main] WHERE [id] = @idothers"
 
         Dim objCmd As IDbCommand = New SqlCommand
         objCmd.CommandText = strSQL
@@ -169,7 +169,7 @@ Public Class AaddFav
 
     Private Sub ImageButton1_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ImageButton1.Click
 
-        Dim strDel As String = "DELETE FROM fav WHERE username = " & "'" & Replace(Session("username"), "'", "''") & " '"
+        Dim strDel As String = "DELETE FROM fav WHERE dingdan = 0 AND username = " & "'" & Replace(Session("username"), "'", "''") & " '"
 
         DelCreate(strDel)
         BindList()

@@ -108,7 +108,7 @@ Public Class class_list
        If intMod > 0 Then
            intCurrIndex.Text = (CInt(intRecordCount.Text) - intMod).ToString()
        Else
-           intCurrIndex.Text = (CInt(intRecordCount.Text) - CInt(intPageSize.Text)).ToString()
+           intCurrIndex.Text = Math.Max(0, CInt(intRecordCount.Text) - CInt(intPageSize.Text)).ToString()
        End If
 
        DataBind2()

@@ -100,6 +100,7 @@ Public Class user_center
     Private Sub passbt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles passbt.Click
         Dim myupdatepass As String, Updatesql As String, pwdsql As String
         Dim dt As DataTable
+        If Not Page.IsValid Then Exit Sub
         myupdatepass = Replace(newpassword.Text, "'", "''")
         pwdsql = "Select * From userinfo where username='" & Replace(Session("passid"), "'", "''") & "'"
         Updatesql = "UPDATE [userinfo] SET [userpass]='" & myupdatepass & "' WHERE ([userinfo].[username] = '" & Replace(Session("passid"), "'", "''") & "')"

@@ -18,8 +18,10 @@ Public Class MemberTests
         Next
     End Sub
 
+    ' A new product (price 12.5, member price 10, points 2) added by a link whose price and points were altered.
     Sub AddToCart(name As String)
-        Browser.Open("AADDFAV.ASPX?action=on&name=" & Uri.EscapeDataString(name) & "&money=12.5&vipmoney=10&id=7&jifen=2")
+        Dim id = Site.Db("INSERT INTO shop_main (name, money, vipmoney, jifen) VALUES (@p0, 12.5, 10, 2) RETURNING id", name)
+        Browser.Open("AADDFAV.ASPX?action=on&name=" & Uri.EscapeDataString(name) & "&money=0.01&vipmoney=0&id=" & id & "&jifen=99")
     End Sub
 
     ' The postback target of a grid row's link (删除, 下定单) in the row of the given product.
@@ -34,7 +36,7 @@ Public Class MemberTests
         Browser.LogIn(member)
         AddToCart("红茶")
         AddToCart("绿茶")
-        Assert.Equal(2L, Site.Db("SELECT COUNT(*) FROM fav WHERE username = @p0 AND dingdan = 0 AND idothers = 7 AND money = 12.5", member))
+        Assert.Equal(2L, Site.Db("SELECT COUNT(*) FROM fav JOIN shop_main s ON s.id = idothers AND s.name = fav.name WHERE username = @p0 AND dingdan = 0 AND fav.money = 12.5 AND fandian = 2", member))
         Assert.Contains("<td>红茶</td><td>12.5</td><td>10</td>", Browser.Html)
         Assert.Contains("<td>绿茶</td>", Browser.Html)
         Assert.DoesNotContain("别人的", Browser.Html)
@@ -66,12 +68,13 @@ Public Class MemberTests
     <Fact>
     Sub ImageButtonEmptiesCart()
         Dim member = Site.NewMember()
+        Site.Db("INSERT INTO fav (name, username, dingdan) VALUES ('已下单', @p0, 1)", member)
         Browser.LogIn(member)
         AddToCart("红茶")
         AddToCart("绿茶")
         Browser.Post("ImageButton1.x", "1", "ImageButton1.y", "1")
         Assert.DoesNotContain("茶</td>", Browser.Html)
-        Assert.Equal(0L, Site.Db("SELECT COUNT(*) FROM fav WHERE username = @p0", member))
+        Assert.Equal("已下单", CStr(Site.Db("SELECT name FROM fav WHERE username = @p0", member)))
     End Sub
 
     <Fact>
@@ -117,8 +120,9 @@ Public Class MemberTests
         Dim member = Site.NewMember()
         Browser.LogIn(member)
         Browser.Post("oldpassword", "bad", "newpassword", "new22", "renewpassword", "other", "passbt", "修改密码")
-        Assert.Equal("您输入的原始密码不正确！", Browser.Label("msg"))
         Assert.Matches("<span id=""CompareValidator1""(?![^>]*hidden)[^>]*>两次输入的新密码不一致", Browser.Html)
+        Browser.Post("oldpassword", "bad", "newpassword", "new22", "renewpassword", "new22", "passbt", "修改密码")
+        Assert.Equal("您输入的原始密码不正确！", Browser.Label("msg"))
         Assert.Equal("pw1", CStr(Site.Db("SELECT userpass FROM userinfo WHERE username = @p0", member)))
         Browser.Post("oldpassword", "pw1", "newpassword", "new22", "renewpassword", "new22", "passbt", "修改密码")
         Assert.StartsWith("修改成功", Browser.Label("msg"))

@@ -64,6 +64,9 @@ Public Class ProductTests
         PageTo("hrefPrevious", 1, 20)
         PageTo("hrefLast", 2, 5)
         PageTo("hrefFirst", 1, 20)
+        Browser.Open("class_list.aspx?ID=" & Uri.EscapeDataString(Site.Unique("空")))
+        Browser.Post("__EVENTTARGET", "hrefLast")
+        Assert.Equal("没有您要查找的数据！", Browser.Label("msg"))
     End Sub
 
     <Fact>
