@@ -2,12 +2,12 @@
 <html><head><title>会员中心</title></head>
 <body><form id="Form1" runat="server">
 <h3>我的定单</h3>
-<asp:DataGrid id="DDDataGrid" runat="server" AllowPaging="True" PageSize="10" AutoGenerateColumns="False" OnPageIndexChanged="Datagrid1_pageIndexChanged">
+<asp:DataGrid id="DDDataGrid" runat="server" AllowPaging="True" PageSize="10" AutoGenerateColumns="False" OnPageIndexChanged="DDDataGrid_pageIndexChanged">
 <Columns>
 <asp:BoundColumn DataField="name" HeaderText="商品" />
 <asp:BoundColumn DataField="money" HeaderText="价格" />
 <asp:BoundColumn DataField="dtt" HeaderText="下单时间" />
-<asp:TemplateColumn HeaderText="状态"><ItemTemplate><%# Evenchuli(Eval("chuli")) %></ItemTemplate></asp:TemplateColumn>
+<asp:TemplateColumn HeaderText="状态"><ItemTemplate><%# chuliText(Eval("chuli")) %></ItemTemplate></asp:TemplateColumn>
 </Columns></asp:DataGrid>
 <h3>我的短信</h3><asp:DataGrid id="Datamsg" runat="server" />
 <h3>资金记录</h3><asp:DataGrid id="Datamymoney" runat="server" />

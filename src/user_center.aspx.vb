@@ -43,7 +43,7 @@ Public Class user_center
     Public Sub repassword()
 
     End Sub
-    Function Evenchuli(ByVal chuli As Boolean) As String
+    Function chuliText(ByVal chuli As Boolean) As String
         If chuli = True Then
             Return "【已处理】"
         Else
@@ -51,17 +51,17 @@ Public Class user_center
         End If
     End Function
 
-    Sub Datagrid1_pageIndexChanged(ByVal sender As Object, ByVal e As DataGridPageChangedEventArgs)
+    Sub DDDataGrid_pageIndexChanged(ByVal sender As Object, ByVal e As DataGridPageChangedEventArgs)
         '设置数据表翻页
         DDDataGrid.CurrentPageIndex = e.NewPageIndex
         BindList()
     End Sub
 
     Sub BindList()
-        Dim myupdatesql As String
-        myupdatesql = "SELECT [fav].* FROM [fav] WHERE (([fav].[username] = '" & toSQL(Session("username")) & " ') AND ([fav].[dingdan] = 1)) "
+        Dim favsql As String
+        favsql = "SELECT [fav].* FROM [fav] WHERE (([fav].[username] = '" & toSQL(Session("username")) & " ') AND ([fav].[dingdan] = 1)) "
 
-        DDDataGrid.DataSource = CreateDataSet(myupdatesql, "shopseil", "shop_main")
+        DDDataGrid.DataSource = CreateDataSet(favsql, "shopseil", "shop_main")
         Datamsg.DataSource = CreateDataSetshop("select * from msg where msgto='" & toSQL(Session("username")) & "'", "userinfo")
         Datamymoney.DataSource = CreateDataSetshop("select * from money where foruser='" & toSQL(Session("username")) & "'", "money")
         DataGrid1.DataSource = CreateDataSetshop("select * from money where jifen<>0 and foruser='" & toSQL(Session("username")) & "'", "money")
@@ -71,10 +71,10 @@ Public Class user_center
         Page.DataBind()
     End Sub
     Sub BindListdownuser()
-        Dim myupdatesql As String
-        myupdatesql = "SELECT * FROM [userinfo] WHERE ([userinfo].[superior] = '" & toSQL(Session("username")) & " ') "
+        Dim usersql As String
+        usersql = "SELECT * FROM [userinfo] WHERE ([userinfo].[superior] = '" & toSQL(Session("username")) & " ') "
 
-        down_user.DataSource = CreateDataSet(myupdatesql, "shopseil", "userinfo")
+        down_user.DataSource = CreateDataSet(usersql, "shopseil", "userinfo")
 
         down_user.DataBind()
     End Sub
@@ -123,6 +123,5 @@ Public Class user_center
             insertCreate("INSERT INTO [msg] ([msgtitle], [msgtext], [msgto], [msgfrom]) VALUES ('" & toSQL(mailsubject.Text) & "', '" & toSQL(Textmsg.Text) & "', '" & toSQL(maito.Text) & "', '" & toSQL(Session("username")) & "')")
             msgmsg.Text = "发送成功"
         End If
-        Dim dt As String
     End Sub
 End Class
