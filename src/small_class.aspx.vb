@@ -31,27 +31,26 @@ Public Class small_class
         Dim Mydataset As System.Data.DataSet = CreateDataSet(aSQL, "shopseil", "class")
         DropDownList1.Items.Clear()
         Dim DBRow As DataRow
-        Dim BodyName As String
+        Dim ClassName As String
         For Each DBRow In Mydataset.Tables(0).Rows
             ' The trimmed name is both the item text and its value, and that value later filters
             ' the grid and is stored as appertain.
-            BodyName = Trim(DBRow.Item(0))
-            DropDownList1.Items.Add(BodyName)
+            ClassName = Trim(DBRow.Item(0))
+            DropDownList1.Items.Add(ClassName)
         Next
         ' Page.DataBind also rebinds DataGrid1 with whatever DataSource it has in this request.
         Page.DataBind()
     End Sub
-    Function BindgridList(ByVal byc As String) As Integer
+    Function BindgridList(ByVal bigclass As String) As Integer
         ' Single quotes are doubled so that a name containing one stays inside the string literal.
-        Dim aSQL As String = "Select * From class where appertain='" & Replace(byc, "'", "''") & "'"
+        Dim aSQL As String = "Select * From class where appertain='" & Replace(bigclass, "'", "''") & "'"
         DataGrid1.DataSource = CreateDataSet(aSQL, "shopseil", "class")
         Page.DataBind()
     End Function
-    Sub selelt(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub DropDownList1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Label1 keeps its text across postbacks: the category whose subcategories the grid shows.
         Label1.Text = DropDownList1.SelectedValue
-        Dim ssad As String = DropDownList1.SelectedValue
-        BindgridList(ssad)
+        BindgridList(DropDownList1.SelectedValue)
     End Sub
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not IsPostBack Then
@@ -63,13 +62,13 @@ Public Class small_class
         ' The new subcategory belongs to the category selected in the list, and brs always starts
         ' at '0'. Every value is sent as quoted text, so any conversion to the column types is
         ' left to the database.
-        Dim ss As String = "INSERT INTO [class] ([class], [compositor], [appertain], [brs],[toptuijian]) VALUES ('" & Replace(TextBox1.Text, "'", "''") & "', '" & Replace(TextBox2.Text, "'", "''") & "', '" & Replace(DropDownList1.SelectedValue, "'", "''") & "', '0','" & Replace(RadioButtonList1.SelectedValue, "'", "''") & "')"
-        insertCreate(ss)
+        Dim strSQL As String = "INSERT INTO [class] ([class], [compositor], [appertain], [brs],[toptuijian]) VALUES ('" & Replace(TextBox1.Text, "'", "''") & "', '" & Replace(TextBox2.Text, "'", "''") & "', '" & Replace(DropDownList1.SelectedValue, "'", "''") & "', '0','" & Replace(RadioButtonList1.SelectedValue, "'", "''") & "')"
+        insertCreate(strSQL)
         ' The grid shows the category the subcategory was added to.
         Label1.Text = DropDownList1.SelectedValue
         BindgridList(Label1.Text)
     End Sub
-    Function EvenOrOddmoney(ByVal toptuijian As Integer) As String
+    Function tuijianText(ByVal toptuijian As Integer) As String
         If toptuijian = True Then
             Return "推荐"
         Else
