@@ -6,7 +6,7 @@ function deletedConfirm() { return confirm('确定要删除这件商品吗？');
 function ddConfirm() { return confirm('确定要下这个定单吗？'); }
 </script></head>
 <body><form id="Form1" runat="server">
-<asp:DataGrid id="DataGrid1" runat="server" AutoGenerateColumns="False" OnDeleteCommand="delmoto" OnItemCommand="EventHandler">
+<asp:DataGrid id="DataGrid1" runat="server" AutoGenerateColumns="False" OnDeleteCommand="DataGrid1_DeleteCommand" OnItemCommand="DataGrid1_ItemCommand">
 <Columns>
 <asp:BoundColumn DataField="id" HeaderText="编号" />
 <asp:BoundColumn DataField="name" HeaderText="商品" />

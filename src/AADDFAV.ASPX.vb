@@ -24,9 +24,9 @@ Public Class AaddFav
 
 #End Region
     Sub BindList()
-        Dim str7 As String
-        str7 = "SELECT [fav].* FROM [fav] WHERE (([fav].[username] = '" & Replace(Session("username"), "'", "''") & " ') AND ([fav].[dingdan] = 0)) "
-        DataGrid1.DataSource = CreateDataSet(str7, "shopseil", "shop_main")
+        Dim strSQL As String
+        strSQL = "SELECT [fav].* FROM [fav] WHERE (([fav].[username] = '" & Replace(Session("username"), "'", "''") & " ') AND ([fav].[dingdan] = 0)) "
+        DataGrid1.DataSource = CreateDataSet(strSQL, "shopseil", "shop_main")
         Page.DataBind()
     End Sub
     Function MyInsertMethod(ByVal name As String, ByVal money As String, ByVal vipmoney As String, ByVal idothers As Integer, ByVal username As String, ByVal jifen As String) As Integer
@@ -131,7 +131,7 @@ Public Class AaddFav
 
 
 
-    Sub delmoto(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
+    Sub DataGrid1_DeleteCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
 
         Dim deletedItem As TableRow = e.Item
         Dim id As String = deletedItem.Cells(0).Text '刚单击的 link 所在的行的 id
@@ -143,7 +143,7 @@ Public Class AaddFav
 
 
     End Sub
-    Sub myDataGrid_ItemCreated(ByVal sender As Object, ByVal e As DataGridItemEventArgs) Handles DataGrid1.ItemCreated
+    Sub DataGrid1_ItemCreated(ByVal sender As Object, ByVal e As DataGridItemEventArgs) Handles DataGrid1.ItemCreated
 
         Dim item As TableRow = e.Item
         With item
@@ -152,7 +152,7 @@ Public Class AaddFav
         End With
     End Sub
 
-    Sub EventHandler(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
+    Sub DataGrid1_ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
 
         If e.CommandName = "dingdan" Then   '通过判断自定义事件  转换事件参数
             Dim updatedItem As TableRow = e.Item
