@@ -24,8 +24,8 @@ Public Class buy
         Dim dt As DataTable = New DataTable
         Dim dr As DataRow
         Dim i As Integer
-        Dim aa() As String
-        Dim mystr() As String
+        Dim records() As String
+        Dim fields() As String
         dt.Columns.Add(New DataColumn("ID", GetType(Integer)))
         dt.Columns.Add(New DataColumn("资源ID", GetType(Integer)))
 
@@ -33,17 +33,17 @@ Public Class buy
         dt.Columns.Add(New DataColumn("开始时间", GetType(DateTime)))
         dt.Columns.Add(New DataColumn("结束时间", GetType(DateTime)))
         dt.Columns.Add(New DataColumn("数量", GetType(Integer)))
-        aa = Split(Session("allrec"), "|")
-        For i = 0 To aa.Length - 1
-            mystr = Split(aa(i), ",")
-            If mystr.Length > 1 Then
+        records = Split(Session("allrec"), "|")
+        For i = 0 To records.Length - 1
+            fields = Split(records(i), ",")
+            If fields.Length > 1 Then
                 dr = dt.NewRow
                 dr(0) = i + 1
-                dr(1) = mystr(0)
-                dr(2) = mystr(1)
-                dr(3) = CDate(mystr(2))
-                dr(4) = CDate(mystr(3))
-                dr(5) = CInt(mystr(4))
+                dr(1) = fields(0)
+                dr(2) = fields(1)
+                dr(3) = CDate(fields(2))
+                dr(4) = CDate(fields(3))
+                dr(5) = CInt(fields(4))
                 dt.Rows.Add(dr)
             End If
         Next

@@ -20,8 +20,8 @@ Public Class class_list
    Private Sub DataBind2()
        Dim conn As String
        conn = sqlstring '数据库连接
-       Dim str1 As String
-       str1 = Replace(Request.QueryString("ID"), "'", "") '获得大类的ID值
+       Dim classid As String
+       classid = Replace(Request.QueryString("ID"), "'", "") '获得大类的ID值
 
        Dim dadapter As SqlClient.SqlDataAdapter
        Dim dset As DataSet
@@ -31,7 +31,7 @@ Public Class class_list
        ElseIf Request.QueryString("searchclass") <> "" Then
            strSQL = "Select * From shop_main where big_class='" & toSQL(Request.QueryString("searchclass")) & "' and name like '%" & toSQL(Request.QueryString("ser")) & "%'"
        Else
-           strSQL = "Select * From shop_main where big_class='" & str1 & "' or small_class= '" & str1 & "'" '显示该种商品的数据的SQL语句
+           strSQL = "Select * From shop_main where big_class='" & classid & "' or small_class= '" & classid & "'" '显示该种商品的数据的SQL语句
        End If
        dadapter = New SqlClient.SqlDataAdapter(strSQL, conn) '装载数据库
        dset = New DataSet
@@ -48,10 +48,10 @@ Public Class class_list
        dadapter.Fill(dset, CInt(intCurrIndex.Text), CInt(intPageSize.Text), "Document")
 
 
-       Dim strDel2 As String '定义SQL语句
-       strDel2 = "SELECT * FROM class where appertain='" & Replace(Request.QueryString("ID"), "'", "") & "'"
+       Dim strClassSQL As String '定义SQL语句
+       strClassSQL = "SELECT * FROM class where appertain='" & Replace(Request.QueryString("ID"), "'", "") & "'"
 
-       Datalist2.DataSource = CreateDataSetshop(strDel2, "class") '得到子类的勾连项的内容
+       Datalist2.DataSource = CreateDataSetshop(strClassSQL, "class") '得到子类的勾连项的内容
 
        DataList1.DataSource = dset.Tables(0).DefaultView
        If dset.Tables(0).Rows.Count = 0 Then
